@@ -3,7 +3,7 @@ Partial Module CodeAlg
     ''' Clicking Start shows the question in the row given by Память1. Column 0 holds the question
     ''' text and columns 1 to 3 hold the three answers.
     ''' </summary>
-    Sub Окно10Старт0_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно10Старт0_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Старт0.Click
         ' Handlers do nothing while the project is initializing. The exit comes before ps is
         ' created, so no Zavershit call is needed.
         If RunProj.isINITIALIZATED Then Exit Sub
@@ -22,7 +22,7 @@ Partial Module CodeAlg
     End Sub
 End Module
 Partial Module CodeAlg
-    Sub Окно10Кнопка50_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно10Кнопка50_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Кнопка50.Click
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно10Кнопка50.MyObj, e, Nothing, "Клик")
         ' This only changes the counter. The label and button states are handled by the Память1
@@ -30,13 +30,13 @@ Partial Module CodeAlg
         RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(CStr(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value)) + ToDouble("1")
         ps.Zavershit()
     End Sub
-    Sub Окно10Кнопка60_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно10Кнопка60_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Кнопка60.Click
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно10Кнопка60.MyObj, e, Nothing, "Клик")
         RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(CStr(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value)) - ToDouble("1")
         ps.Zavershit()
     End Sub
-    Sub Окно10Память10_Changedvalue(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно10Память10_Changedvalue(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Память10.Changedvalue
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно10Память10.MyObj, e, Nothing, "Изменилось значение")
         RunProj.GetObjFromUniqName("Окно1.Надпись1").Props.Text = "Вопрос№ " & RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value
@@ -66,7 +66,7 @@ Partial Module CodeAlg
     End Sub
 End Module
 Partial Module CodeAlg
-    Sub Окно10Память20_Changedvalue(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно10Память20_Changedvalue(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Память20.Changedvalue
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно10Память20.MyObj, e, Nothing, "Изменилось значение")
         RunProj.GetObjFromUniqName("Окно1.Надпись3").Props.Text = "Перейти к вопросу № " & RunProj.GetObjFromUniqName("Окно1.Память2").Props.Value
@@ -74,7 +74,7 @@ Partial Module CodeAlg
     End Sub
 End Module
 Partial Module CodeAlg
-    Sub Окно20Окно20_Created(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно20Окно20_Created(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно20Окно20.Created
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно20Окно20.MyObj, e, Nothing, "Создание")
         ' The same path and mode are used by the save button, so a saved table reloads unchanged.
@@ -84,7 +84,7 @@ Partial Module CodeAlg
     End Sub
 End Module
 Partial Module CodeAlg
-    Sub Окно20Кнопка10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub Окно20Кнопка10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно20Кнопка10.Click
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно20Кнопка10.MyObj, e, Nothing, "Клик")
         RunProj.GetObjFromUniqName("_Полезные объекты._Файлы и папки").Props.Saveinfile("\Рисунки\1", RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Rows, "по умолчанию")

@@ -10,6 +10,12 @@ Module CodeAlg
     Public WithEvents Окно10Кнопка30 As runB
     Public WithEvents Окно20Окно20 As runF
     Public WithEvents _Полезные_объекты0_Полезные_объекты0 As runF
+    Public WithEvents Окно10Старт0 As runB
+    Public WithEvents Окно10Кнопка50 As runB
+    Public WithEvents Окно10Кнопка60 As runB
+    Public WithEvents Окно10Память10 As runMem
+    Public WithEvents Окно10Память20 As runMem
+    Public WithEvents Окно20Кнопка10 As runB
 
     'Здесь программируем на vb:
     'Код доступен из любого места внутри модуля
