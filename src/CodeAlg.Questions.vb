@@ -14,7 +14,7 @@ Partial Module CodeAlg
         RunProj.GetObjFromUniqName("Окно1.Кнопка3").Props.Text = RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value, 3)
         ' The counter is advanced only after the row is read. The row index is zero-based and the
         ' shown number is one-based: row 0 is shown as "Вопрос№ 1".
-        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(CStr(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value)) + ToDouble("1")
+        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) + 1
         RunProj.GetObjFromUniqName("Окно1.Кнопка1").Props.Enabled = "Да"
         RunProj.GetObjFromUniqName("Окно1.Кнопка2").Props.Enabled = "Да"
         RunProj.GetObjFromUniqName("Окно1.Кнопка3").Props.Enabled = "Да"
@@ -27,13 +27,13 @@ Partial Module CodeAlg
         Dim ps As New PropertysSobyt(Окно10Кнопка50.MyObj, e, Nothing, "Клик")
         ' This only changes the counter. The label and button states are handled by the Память1
         ' change handler.
-        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(CStr(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value)) + ToDouble("1")
+        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) + 1
         ps.Zavershit()
     End Sub
     Sub Окно10Кнопка60_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Кнопка60.Click
         If RunProj.isINITIALIZATED Then Exit Sub
         Dim ps As New PropertysSobyt(Окно10Кнопка60.MyObj, e, Nothing, "Клик")
-        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(CStr(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value)) - ToDouble("1")
+        RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value = ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - 1
         ps.Zavershit()
     End Sub
     Sub Окно10Память10_Changedvalue(ByVal sender As Object, ByVal e As System.EventArgs) Handles Окно10Память10.Changedvalue

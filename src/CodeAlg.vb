@@ -112,7 +112,7 @@ Module CodeAlg
 
         ' Окно2 is shown only when Keyboardcontrol equals "Да", compared without regard to case;
         ' any other value hides it.
-        If returnBoolean(CStr(UCase(RunProj.GetObjFromUniqName("_Полезные объекты._Система").Props.Keyboardcontrol) = UCase("Да"))) Then
+        If returnBoolean(UCase(RunProj.GetObjFromUniqName("_Полезные объекты._Система").Props.Keyboardcontrol) = UCase("Да")) Then
             RunProj.GetObjFromUniqName("Окно2.Окно2").Props.Visible = "Да"
         Else
             RunProj.GetObjFromUniqName("Окно2.Окно2").Props.Visible = "Нет"
@@ -129,7 +129,7 @@ Module CodeAlg
         ' to the row; with Память1 = 3 the entry at index 2, column 4 is read. The stored answer
         ' is compared as a string with this button's number ("1"); for example, if that cell holds
         ' "1", Надпись2 shows "Верю".
-        If returnBoolean(CStr(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - ToDouble("1"), 4)) = UCase("1"))) Then
+        If returnBoolean(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - 1, 4)) = UCase("1")) Then
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Верю"
         Else
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Не верю"
@@ -146,7 +146,7 @@ Module CodeAlg
         If RunProj.isINITIALIZATED Then Exit Sub 'если проект в процессе загрузки, то не выполняем событие.
         Dim sob As PropertysSobyt = New PropertysSobyt(Окно10Кнопка20.MyObj, e, Nothing, "Клик")
 
-        If returnBoolean(CStr(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - ToDouble("1"), 4)) = UCase("2"))) Then
+        If returnBoolean(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - 1, 4)) = UCase("2")) Then
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Верю"
         Else
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Не верю"
@@ -161,7 +161,7 @@ Module CodeAlg
         If RunProj.isINITIALIZATED Then Exit Sub 'если проект в процессе загрузки, то не выполняем событие.
         Dim sob As PropertysSobyt = New PropertysSobyt(Окно10Кнопка30.MyObj, e, Nothing, "Клик")
 
-        If returnBoolean(CStr(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - ToDouble("1"), 4)) = UCase("3"))) Then
+        If returnBoolean(UCase(RunProj.GetObjFromUniqName("Окно2.Таблица1").Props.Itemvalue(ToDouble(RunProj.GetObjFromUniqName("Окно1.Память1").Props.Value) - 1, 4)) = UCase("3")) Then
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Верю"
         Else
             RunProj.GetObjFromUniqName("Окно1.Надпись2").Props.Text = "Не верю"

@@ -29,7 +29,7 @@ Public Structure MySplitStruct
     ''' </summary>
     Public Sub New(ByVal texts As String)
         splity = New String(0) {}
-        splity(0) = CStr(0)
+        splity(0) = "0"
         texty = New String(0) {}
         texty(0) = texts
         indexy = New Integer(0) {}
