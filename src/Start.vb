@@ -11,21 +11,20 @@ Module Start
         proj = New RunProj
 
         Окно10Окно10 = Okno("Окно1", "Да", 440, 290)
-        Dim o1 = Окно10Окно10
-        Окно10Текстовый_документ10 = Dobavit(o1, "Текстовый документ1", New runRT With {.Bounds = New Rectangle(10, 10, 420, 100)})
+        Окно10Текстовый_документ10 = Dobavit(Окно10Окно10, "Текстовый документ1", New runRT With {.Bounds = New Rectangle(10, 10, 420, 100)})
         Окно10Текстовый_документ10.Props.InternetLink = "Да"
-        Окно10Кнопка10 = Dobavit(o1, "Кнопка1", New runB With {.Bounds = New Rectangle(10, 120, 135, 30), .Enabled = False})
-        Окно10Кнопка20 = Dobavit(o1, "Кнопка2", New runB With {.Bounds = New Rectangle(152, 120, 135, 30), .Enabled = False})
-        Окно10Кнопка30 = Dobavit(o1, "Кнопка3", New runB With {.Bounds = New Rectangle(295, 120, 135, 30), .Enabled = False})
-        Dobavit(o1, "Надпись2", New runL With {.Bounds = New Rectangle(10, 160, 420, 20)})
-        Окно10Старт0 = Dobavit(o1, "Старт", New runB With {.Bounds = New Rectangle(10, 185, 100, 30), .Text = "Старт"})
-        Окно10Кнопка60 = Dobavit(o1, "Кнопка6", New runB With {.Bounds = New Rectangle(120, 185, 100, 30), .Text = "Назад", .Enabled = False})
-        Окно10Кнопка50 = Dobavit(o1, "Кнопка5", New runB With {.Bounds = New Rectangle(230, 185, 100, 30), .Text = "Вперед"})
-        Dobavit(o1, "Надпись1", New runL With {.Bounds = New Rectangle(10, 225, 420, 20), .Text = "Вопрос№ 0"})
-        Dobavit(o1, "Надпись3", New runL With {.Bounds = New Rectangle(10, 255, 420, 20), .Text = "Перейти к вопросу № 0"})
-        Окно10Память10 = Dobavit(o1, "Память1", New runMem)
+        Окно10Кнопка10 = Dobavit(Окно10Окно10, "Кнопка1", New runB With {.Bounds = New Rectangle(10, 120, 135, 30), .Enabled = False})
+        Окно10Кнопка20 = Dobavit(Окно10Окно10, "Кнопка2", New runB With {.Bounds = New Rectangle(152, 120, 135, 30), .Enabled = False})
+        Окно10Кнопка30 = Dobavit(Окно10Окно10, "Кнопка3", New runB With {.Bounds = New Rectangle(295, 120, 135, 30), .Enabled = False})
+        Dobavit(Окно10Окно10, "Надпись2", New runL With {.Bounds = New Rectangle(10, 160, 420, 20)})
+        Окно10Старт0 = Dobavit(Окно10Окно10, "Старт", New runB With {.Bounds = New Rectangle(10, 185, 100, 30), .Text = "Старт"})
+        Окно10Кнопка60 = Dobavit(Окно10Окно10, "Кнопка6", New runB With {.Bounds = New Rectangle(120, 185, 100, 30), .Text = "Назад", .Enabled = False})
+        Окно10Кнопка50 = Dobavit(Окно10Окно10, "Кнопка5", New runB With {.Bounds = New Rectangle(230, 185, 100, 30), .Text = "Вперед"})
+        Dobavit(Окно10Окно10, "Надпись1", New runL With {.Bounds = New Rectangle(10, 225, 420, 20), .Text = "Вопрос№ 0"})
+        Dobavit(Окно10Окно10, "Надпись3", New runL With {.Bounds = New Rectangle(10, 255, 420, 20), .Text = "Перейти к вопросу № 0"})
+        Окно10Память10 = Dobavit(Окно10Окно10, "Память1", New runMem)
         Окно10Память10.Props.Value = "0"
-        Окно10Память20 = Dobavit(o1, "Память2", New runMem)
+        Окно10Память20 = Dobavit(Окно10Окно10, "Память2", New runMem)
         Окно10Память20.Props.Value = "0"
 
         Окно20Окно20 = Okno("Окно2", "Нет", 600, 300)
